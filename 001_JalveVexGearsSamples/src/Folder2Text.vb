@@ -21,7 +21,7 @@ Class Folder2Text
         End If
         Dim dtStart As DateTime = DateTime.Now
         Dim cnt As Long = 0
-        Dim size As Long = 0
+        Dim size As Double = 0
 
         For i As Integer = 0 To files.Length - 1
             Dim dt As DateTime = DateTime.Now
@@ -45,8 +45,6 @@ Class Folder2Text
         Next
         Console.WriteLine()
         Dim ts As TimeSpan = DateTime.Now.Subtract(dtStart)
-        ' Long /= keeps whole megabytes rounded to even, so 1,572,864 bytes (1.5 MB) become 2, and
-        ' the rate below uses that rounded figure.
         size /= (1024 * 1024)
 
         Console.WriteLine("Files  {0} of {1} processed.", cnt, files.Length)

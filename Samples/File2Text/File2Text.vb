@@ -36,8 +36,7 @@ Class File2Text
             End If
         End Try
 
-        Dim timeStop As System.DateTime = System.DateTime.Now
-        Dim dur As System.TimeSpan = timeStop.Subtract(dtStart)
+        Dim dur As System.TimeSpan = System.DateTime.Now.Subtract(dtStart)
 
         System.Console.WriteLine("Converting took {0}", dur.TotalSeconds)
     End Sub
